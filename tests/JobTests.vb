@@ -4,13 +4,13 @@ Imports System.Threading
 Imports Xunit
 
 ' The jobs of the program, each through the form as the program runs it, with the Spotify and
-' Skype stand-ins as processes. All tests share the display and the process table: one class,
-' so they never run in parallel.
+' Skype stand-ins as processes. All tests share the display and the process table, so none run
+' in parallel (xunit.runner.json).
 Public Class JobTests
     Implements IDisposable
 
     Private ReadOnly Skype As New SKYPE4COMLib.Skype
-    Private Form As New Spotify2Skype
+    Private ReadOnly Window As New Spotify2Skype
 
     <DllImport("user32", CharSet:=CharSet.Auto)>
     Private Shared Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
@@ -22,7 +22,7 @@ Public Class JobTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not Form.IsDisposed Then Form.Dispose()
+        If Not Window.IsDisposed Then Window.Dispose()
         EndStandIns()
     End Sub
 
@@ -38,10 +38,10 @@ Public Class JobTests
     End Sub
 
     ' Starts the Spotify stand-in and waits until its window shows.
-    Private Shared Function StartSpotify(ByVal ParamArray track() As String) As Process
+    Private Shared Function StartSpotify(Optional ByVal track As String = Nothing) As Process
         Dim p = Process.Start(Path.Combine(Environment.GetEnvironmentVariable("SPOTIFY_DIR"), "spotify.exe"),
-                              String.Join("", track.Select(Function(t) """" & t & """")))
-        Dim title = "Spotify" & String.Join("", track.Select(Function(t) " - " & t))
+                              If(track Is Nothing, "", """" & track & """"))
+        Dim title = If(track Is Nothing, "Spotify", "Spotify - " & track)
         Assert.True(Pump(Function() FindWindow("SpotifyMainWindow", title) <> IntPtr.Zero), "no window " & title)
         Return p
     End Function
@@ -64,99 +64,99 @@ Public Class JobTests
 
     <Fact>
     Public Sub StartShowsTheWindowWithNeitherProgramRunning()
-        Form.Show()
-        Assert.Equal("Spotify2Skype", Form.Text)
-        Assert.Equal("Start Spotify", Form.StartSpotify.Text)
-        Assert.True(Form.StartSpotify.Enabled)
-        Assert.Equal("Start Skype", Form.StartSkype.Text)
-        Assert.True(Form.StartSkype.Enabled)
-        Assert.Equal("No Song Playing", Form.CurrentSongInfo.Text)
-        Assert.Equal("%playing%", Form.SkypeMoodMessage.Text)
-        Assert.Same(Form.ContextMenuStrip1, Form.NotifyIcon1.ContextMenuStrip)
-        Assert.Equal("Exit", Form.NotifyIcon1.ContextMenuStrip.Items(0).Text)
-        Assert.False(Form.CheckTimer.Enabled)
+        Window.Show()
+        Assert.Equal("Spotify2Skype", Window.Text)
+        Assert.Equal("Start Spotify", Window.StartSpotify.Text)
+        Assert.True(Window.StartSpotify.Enabled)
+        Assert.Equal("Start Skype", Window.StartSkype.Text)
+        Assert.True(Window.StartSkype.Enabled)
+        Assert.Equal("No Song Playing", Window.CurrentSongInfo.Text)
+        Assert.Equal("%playing%", Window.SkypeMoodMessage.Text)
+        Assert.Same(Window.ContextMenuStrip1, Window.NotifyIcon1.ContextMenuStrip)
+        Assert.Equal("Exit", Window.NotifyIcon1.ContextMenuStrip.Items(0).Text)
+        Assert.False(Window.CheckTimer.Enabled)
     End Sub
 
     <Fact>
     Public Sub SpotifyPlayingShowsItsTrack()
         StartSpotify("Daft Punk – One More Time")
-        Form.Show()
-        Assert.Equal("Spotify is running", Form.StartSpotify.Text)
-        Assert.False(Form.StartSpotify.Enabled)
-        Assert.Equal("Daft Punk – One More Time", Form.CurrentSongInfo.Text)
+        Window.Show()
+        Assert.Equal("Spotify is running", Window.StartSpotify.Text)
+        Assert.False(Window.StartSpotify.Enabled)
+        Assert.Equal("Daft Punk – One More Time", Window.CurrentSongInfo.Text)
     End Sub
 
     <Fact>
     Public Sub SkypeRunningGetsTheTemplateWithTheTrack()
         StartSpotify("Air – La femme d'argent")
         StartSkype()
-        Form.SkypeMoodMessage.Text = "Listening to %playing%"
-        Form.Show()
-        Assert.Equal("Skype is running", Form.StartSkype.Text)
-        Assert.False(Form.StartSkype.Enabled)
+        Window.SkypeMoodMessage.Text = "Listening to %playing%"
+        Window.Show()
+        Assert.Equal("Skype is running", Window.StartSkype.Text)
+        Assert.False(Window.StartSkype.Enabled)
         Assert.Equal("Listening to Air – La femme d'argent", Skype.CurrentUserProfile.RichMoodText)
-        Assert.True(Form.CheckTimer.Enabled)
+        Assert.True(Window.CheckTimer.Enabled)
     End Sub
 
     <Fact>
     Public Sub StartSpotifyStartsItFromTheRegistryFolder()
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Spotify", "", Environment.GetEnvironmentVariable("SPOTIFY_DIR"))
-        Form.Show()
-        Form.StartSpotify.PerformClick()
+        Window.Show()
+        Window.StartSpotify.PerformClick()
         Assert.NotEmpty(Process.GetProcessesByName("Spotify"))
-        Assert.Equal("Spotify is running", Form.StartSpotify.Text)
+        Assert.Equal("Spotify is running", Window.StartSpotify.Text)
     End Sub
 
     <Fact>
     Public Sub StartSkypeStartsTheClientAndWaits()
-        Form.Show()
-        Form.StartSkype.PerformClick()
+        Window.Show()
+        Window.StartSkype.PerformClick()
         Assert.NotEmpty(Process.GetProcessesByName("Skype"))
-        Assert.Equal("Skype is running", Form.StartSkype.Text)
+        Assert.Equal("Skype is running", Window.StartSkype.Text)
     End Sub
 
     <Fact>
     Public Sub PollingFollowsTheTrackAndStopsWithoutSpotify()
         Dim first = StartSpotify("First")
         StartSkype()
-        Form.Show()
+        Window.Show()
         StartSpotify("Second")
         first.Kill()
-        Assert.True(Pump(Function() Form.CurrentSongInfo.Text = "Second"))
+        Assert.True(Pump(Function() Window.CurrentSongInfo.Text = "Second"))
         Assert.Equal("Second", Skype.CurrentUserProfile.RichMoodText)
         EndStandIns()
-        Assert.True(Pump(Function() Form.StartSpotify.Text = "Start Spotify"))
-        Assert.False(Form.CheckTimer.Enabled)
+        Assert.True(Pump(Function() Window.StartSpotify.Text = "Start Spotify"))
+        Assert.False(Window.CheckTimer.Enabled)
     End Sub
 
     <Fact>
     Public Sub ClosingWithSkypeRunningEmptiesTheMood()
         StartSpotify("Moby – Porcelain")
         StartSkype()
-        Form.Show()
+        Window.Show()
         Assert.Equal("Moby – Porcelain", Skype.CurrentUserProfile.RichMoodText)
-        Form.Close()
+        Window.Close()
         Assert.Equal("", Skype.CurrentUserProfile.RichMoodText)
     End Sub
 
     <Fact>
     Public Sub MinimizingHidesAndTrayDoubleClicksToggleTheWindow()
-        Form.Show()
-        Form.WindowState = FormWindowState.Minimized
-        Assert.True(Pump(Function() Not Form.Visible))
+        Window.Show()
+        Window.WindowState = FormWindowState.Minimized
+        Assert.True(Pump(Function() Not Window.Visible))
         Dim doubleClick = GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each shown In {True, False, True}
-            doubleClick.Invoke(Form.NotifyIcon1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
-            Assert.Equal(shown, Form.Visible)
+            doubleClick.Invoke(Window.NotifyIcon1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+            Assert.Equal(shown, Window.Visible)
         Next
-        Assert.Equal(FormWindowState.Normal, Form.WindowState)
+        Assert.Equal(FormWindowState.Normal, Window.WindowState)
     End Sub
 
     <Fact>
     Public Sub TrayMenuExitClosesTheProgram()
-        Form.Show()
-        Form.ExitToolStripMenuItem.PerformClick()
-        Assert.True(Form.IsDisposed)
+        Window.Show()
+        Window.ExitToolStripMenuItem.PerformClick()
+        Assert.True(Window.IsDisposed)
     End Sub
 
     ' Spotify's window titled "Spotify" alone: nothing plays, so no song and an empty mood.
@@ -164,9 +164,9 @@ Public Class JobTests
     Public Sub NothingPlayingGivesNoSongAndAnEmptyMood()
         StartSpotify()
         StartSkype()
-        Form.SkypeMoodMessage.Text = "Listening to %playing%"
-        Form.Show()
-        Assert.Equal("No Song Playing", Form.CurrentSongInfo.Text)
+        Window.SkypeMoodMessage.Text = "Listening to %playing%"
+        Window.Show()
+        Assert.Equal("No Song Playing", Window.CurrentSongInfo.Text)
         Assert.Equal("", Skype.CurrentUserProfile.RichMoodText)
     End Sub
 End Class
