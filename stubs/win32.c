@@ -9,10 +9,18 @@
 
 void Sleep(int ms) { usleep((useconds_t)ms * 1000); }
 
+static Display *own;
+static XErrorHandler others;
+
+/* A window that goes away during a walk gives BadWindow on this connection: ignored here, where
+   Xlib's default would end the process. Errors of the host's own connections go on to its handler. */
+static int ignore_own(Display *d, XErrorEvent *e) {
+    return d == own ? 0 : others ? others(d, e) : 0;
+}
+
 static Display *display(void) {
-    static Display *d;
-    if (!d) d = XOpenDisplay(NULL);
-    return d;
+    if (!own && (own = XOpenDisplay(NULL))) others = XSetErrorHandler(ignore_own);
+    return own;
 }
 
 /* The title of w, to be freed with XFree, or NULL. */
