@@ -14,9 +14,10 @@ Public Class spotify
         Get
             Dim hWnd As IntPtr = FindWindow("SpotifyMainWindow", Nothing)
             If hWnd = IntPtr.Zero Then Return ""
-            Dim title As New StringBuilder(256)
-            GetWindowText(hWnd, title, title.Capacity)
-            If title.ToString().StartsWith("Spotify - ") Then Return title.ToString().Substring(10)
+            Dim buffer As New StringBuilder(256)
+            GetWindowText(hWnd, buffer, buffer.Capacity)
+            Dim title As String = buffer.ToString()
+            If title.StartsWith("Spotify - ") Then Return title.Substring("Spotify - ".Length)
             Return ""
         End Get
     End Property
