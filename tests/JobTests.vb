@@ -100,8 +100,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub StartSpotifyStartsItFromTheRegistryFolder()
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Spotify", "", Environment.GetEnvironmentVariable("SPOTIFY_DIR"))
+        ' With no install folder, the button leaves Spotify to be started later.
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Spotify", "", "")
         Window.Show()
+        Window.StartSpotify.PerformClick()
+        Assert.Equal("Start Spotify", Window.StartSpotify.Text)
+        Assert.True(Window.StartSpotify.Enabled)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Spotify", "", Environment.GetEnvironmentVariable("SPOTIFY_DIR"))
         Window.StartSpotify.PerformClick()
         Assert.NotEmpty(Process.GetProcessesByName("Spotify"))
         Assert.Equal("Spotify is running", Window.StartSpotify.Text)
